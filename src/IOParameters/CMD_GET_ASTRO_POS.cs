@@ -1,0 +1,16 @@
+using System.Linq;
+
+namespace SunFlower.IOParameters
+{
+     /// <summary>
+     /// Single-block astro-position request with the default 1000 ms reply wait.
+     /// </summary>
+     public class CMD_GET_ASTRO_POS : FLABase
+    {
+        public CMD_GET_ASTRO_POS() : base()
+        {
+            this.data.Append(CMD.CMD_GET_ASTRO_POS);
+           
+        }
+    }
+}
