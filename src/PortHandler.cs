@@ -20,6 +20,10 @@ namespace SunFlower
         /// time.
         /// </summary>
         private object lockRead = new object();
+        /// <summary>
+        /// Mono never raises DataReceived, so there this timer polls the port for waiting bytes.
+        /// </summary>
+        private System.Threading.Timer pollTimer;
 
         protected PortStatus portStatus;
         private bool disposed = false;
@@ -31,7 +35,7 @@ namespace SunFlower
         {
             // The state is stored before subscribers run, so they already see it set.
             portStatus = sts;
-            if (ActionStatus != null) ActionStatus(null, new StateEventArgs(sts, msg));
+            if (ActionStatus != null) ActionStatus(null, new StatusEventArgs(sts, msg));
         }
         public event EventHandler ActionRecept;
         public void OnActionOutput(Byte[] output)
@@ -52,6 +56,8 @@ namespace SunFlower
             serialPort.ReadTimeout = 1200;
             serialPort.WriteTimeout = 1200;
             serialPort.DataReceived += new SerialDataReceivedEventHandler(DataReceived);
+            if (Type.GetType("Mono.Runtime") != null)
+                pollTimer = new System.Threading.Timer(PollRead, null, 20, 20);
         }
 
         public void Dispose()
@@ -66,6 +72,7 @@ namespace SunFlower
             {
                 if (disposing)
                 {
+                    if (pollTimer != null) pollTimer.Dispose();
                     serialPort.Dispose();
                 }
             }
@@ -138,6 +145,24 @@ namespace SunFlower
         {
             // Eof events carry no frame to read.
             if (e.EventType != SerialData.Eof) ReadProcessor();
+        }
+
+        private void PollRead(object state)
+        {
+            // A tick that finds a read under way is skipped, so bytes are never waited for twice.
+            if (!System.Threading.Monitor.TryEnter(lockRead)) return;
+            try
+            {
+                if (serialPort.IsOpen && serialPort.BytesToRead > 0) ReadProcessor();
+            }
+            catch (Exception e)
+            {
+                Console.WriteLine(e.Message);
+            }
+            finally
+            {
+                System.Threading.Monitor.Exit(lockRead);
+            }
         }
 
         private void ReadProcessor()

@@ -164,7 +164,7 @@ namespace SunFlower
 
         private void OnStatus(Object sender, EventArgs e)
         {
-            switch (((StateEventArgs)e).Status)
+            switch (((StatusEventArgs)e).Status)
             {
                 case PortStatus.Write:
                 case PortStatus.Read:
@@ -194,7 +194,7 @@ namespace SunFlower
             }
             // A queued Send above raises Write and Waiting first, so listeners get Free after
             // those.
-            this.OnActionStatus(((StateEventArgs)e).Status, ((StateEventArgs)e).Mesage);
+            this.OnActionStatus(((StatusEventArgs)e).Status, ((StatusEventArgs)e).Mesage);
         }
     }
 }

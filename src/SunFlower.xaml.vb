@@ -331,7 +331,7 @@ Partial Public Class SunFlower
     End Sub
 
 
-    Public Sub DrawEllipse(ByVal position As Drawing.Point, ByVal w As Double)
+    Public Sub DrawEllipse(ByVal position As System.Drawing.Point, ByVal w As Double)
         Dim ellipse As New Windows.Shapes.Ellipse()
         ellipse.Height = w * SliderHeight.Value
         ellipse.Width = w * SliderWidth.Value
