@@ -37,6 +37,12 @@ namespace SunFlower.LineAssembly
             base.Append(cmd, toByteArray(a).Concat(toByteArray(b)).ToArray());
         }
 
+        /// byte[]
+        public new void Append(int cmd, byte[] param)
+        {
+            base.Append(cmd, param);
+        }
+
         /// char[]
         public void Append(int cmd, char[] param)
         {

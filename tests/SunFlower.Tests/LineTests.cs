@@ -132,6 +132,26 @@ namespace SunFlower.Tests
         }
 
         [Fact]
+        public void FirmwareFileIsWrittenToProgramMemory()
+        {
+            string file = Path.GetTempFileName();
+            File.WriteAllLines(file, new[] { ProtocolTests.Record(0x0000, 0, 0x00, 0x01, 0x02, 0x03),
+                ProtocolTests.Record(0x0050, 0, 0xDE, 0xAD, 0xBE, 0xEF), ProtocolTests.Record(0, 1) });
+            var commands = IOControllers.BootDialog.Pieces(new BinIntelHEX(file)).ToList();
+            using (var line = new DeviceLine())
+            using (var station = new Station(line.Port))
+            {
+                // BootDialog queues the rest before it sends the first.
+                foreach (FLABase command in commands.Skip(1)) station.Manager.AddToSend(command);
+                station.Manager.Send(commands[0]);
+                string blank = string.Concat(Enumerable.Repeat(" FF", 16));
+                Assert.True(DeviceLine.WaitFor(() => line.Logged("WRITE_PROG_MEM: 00040" + blank + " DE AD BE EF")));
+                Assert.True(line.Logged("WRITE_PROG_MEM: 00000 00 01 02 03" + blank.Substring(0, 36) + blank + blank + blank));
+                Assert.True(DeviceLine.WaitFor(() => station.Statuses.Count(s => s.Status == PortStatus.Free) == 2));
+            }
+        }
+
+        [Fact]
         public void ClosingClosesThePort()
         {
             using (var line = new DeviceLine())

@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Text;
 using SunFlower.IOParameters;
@@ -73,6 +74,32 @@ namespace SunFlower.Tests
             Assert.Equal(new byte[] { 0xF5, 0x03 }, items[3].content);
             var time = Blocks(new CMD_SET_TIME_FROMSTR(new DateTime(2030, 1, 2, 3, 4, 5)));
             Assert.Equal("20300102030407\0", Encoding.ASCII.GetString(time[0].content));
+        }
+
+        public static string Record(int address, int type, params byte[] data)
+        {
+            byte[] fields = new byte[] { (byte)data.Length, (byte)(address >> 8), (byte)address, (byte)type }.Concat(data).ToArray();
+            return ":" + BitConverter.ToString(fields).Replace("-", "") + ((byte)-fields.Sum(b => b)).ToString("X2");
+        }
+
+        [Fact]
+        public void IntelHexRecordsPlaceTheirBytes()
+        {
+            string file = Path.GetTempFileName();
+            File.WriteAllLines(file, new[] {
+                Record(0x0000, 0, 0x01, 0x02),
+                Record(0, 2, 0x08, 0x00), Record(0x0010, 0, 0xAA),
+                Record(0, 4, 0x00, 0x01), Record(0x0020, 0, 0xBB),
+                Record(0, 5, 0x00, 0x00, 0x00, 0x00),
+                Record(0, 1), Record(0x0030, 0, 0xCC) });
+            var hex = new BinIntelHEX(file);
+            Assert.Equal(new byte[] { 0x01, 0x02, 0xFF }, hex.HEXdata.Take(3));
+            Assert.Equal(0xAA, hex.HEXdata[0x8010]);
+            Assert.Equal(0xBB, hex.HEXdata[0x10020]);
+            // Records after the end-of-file record are not read.
+            Assert.Equal(0xFF, hex.HEXdata[0x10030]);
+            Assert.Equal(0x10021, hex.ExtentData);
+            Assert.StartsWith("00000: 01 02 FF", hex.ToString());
         }
 
         [Theory]
