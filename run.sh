@@ -13,6 +13,7 @@ python3 -u stubs/device.py /tmp/sunflower-device "$@" &
 if [ -z "${DISPLAY:-}" ]; then
   Xvfb :99 -screen 0 1024x768x24 &
   export DISPLAY=:99
+  for _ in $(seq 50); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.1; done
   echo "No display: SunFlower runs under Xvfb on :99 (screenshot: import -display :99 -window root shot.png)"
 fi
 cd src/bin/SunFlower/Release/net48

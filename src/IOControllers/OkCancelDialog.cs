@@ -32,7 +32,8 @@ namespace SunFlower.IOControllers
         }
 
         /// <summary>
-        /// Adds a field under the previous one and moves the buttons below it.
+        /// Adds a field under the previous one and moves the buttons below it; with no field it only
+        /// places the buttons.
         /// </summary>
         protected void AddRow(string caption, Control input)
         {

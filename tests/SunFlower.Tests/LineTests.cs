@@ -152,6 +152,14 @@ namespace SunFlower.Tests
         }
 
         [Fact]
+        public void HelpFileShipsBesideTheProgram()
+        {
+            // Form1's helpProvider1 names res/Help.chm, relative to the program's folder.
+            byte[] help = File.ReadAllBytes(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "res", "Help.chm"));
+            Assert.Equal("ITSF", Encoding.ASCII.GetString(help, 0, 4));
+        }
+
+        [Fact]
         public void ClosingClosesThePort()
         {
             using (var line = new DeviceLine())
