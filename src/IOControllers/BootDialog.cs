@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
 using System.Linq;
@@ -16,7 +17,7 @@ namespace SunFlower.IOControllers
         /// <summary>
         /// Bytes in one write command.
         /// </summary>
-        public const int PieceSize = 64;
+        const int PieceSize = 64;
 
         PortManager portManager;
         BinIntelHEX hex;
@@ -77,7 +78,7 @@ namespace SunFlower.IOControllers
         /// <summary>
         /// The image up to its extent, as write commands of PieceSize bytes.
         /// </summary>
-        internal static System.Collections.Generic.IEnumerable<CMD_WRITE_PROG_MEM> Pieces(BinIntelHEX hex)
+        internal static IEnumerable<CMD_WRITE_PROG_MEM> Pieces(BinIntelHEX hex)
         {
             for (int address = 0; address < hex.ExtentData; address += PieceSize)
                 yield return new CMD_WRITE_PROG_MEM((uint)address, hex.HEXdata.Skip(address).Take(Math.Min(PieceSize, hex.ExtentData - address)).ToArray());
