@@ -78,7 +78,7 @@ class Device:
         return block(TIME_STR, text(self.now().strftime("%Y%m%d%H%M%S")))
 
     def coord_blocks(self):
-        return (block(COORD_X, text("%g" % self.lon)) + block(COORD_Y, text("%g" % self.lat))
+        return (block(COORD_X, text("%.8g" % self.lon)) + block(COORD_Y, text("%.8g" % self.lat))
                 + block(COORD_MBARS, struct.pack("<H", self.mbar)))
 
     def position_blocks(self):
@@ -109,7 +109,7 @@ class Device:
                     self.mbar = struct.unpack("<H", values[COORD_MBARS][:2])[0]
                 reply += self.coord_blocks()
                 log("SET_COORD" if header == SET_COORD else "GET_COORD",
-                    "lat %g lon %g mbar %d" % (self.lat, self.lon, self.mbar))
+                    "lat %.8g lon %.8g mbar %d" % (self.lat, self.lon, self.mbar))
             elif header in (RECALIBRATE_X, RECALIBRATE_Y, RECALIBRATE_XY):
                 if header != RECALIBRATE_Y:
                     self.pos_x = 0

@@ -41,6 +41,7 @@ namespace SunFlower.IOControllers
             Controls.Add(bar);
             open.Click += new EventHandler(OpenClick);
             write.Click += new EventHandler(WriteClick);
+            FormClosing += new FormClosingEventHandler(OnClosing);
             portManager.ActionStatus += new EventHandler(OnStatus);
         }
 
@@ -57,7 +58,7 @@ namespace SunFlower.IOControllers
             }
             catch (Exception exc)
             {
-                MessageBox.Show(exc.Message);
+                info.Text = Path.GetFileName(fileDialog.FileName) + ": " + exc.Message;
             }
         }
 
@@ -82,6 +83,13 @@ namespace SunFlower.IOControllers
         {
             for (int address = 0; address < hex.ExtentData; address += PieceSize)
                 yield return new CMD_WRITE_PROG_MEM((uint)address, hex.HEXdata.Skip(address).Take(Math.Min(PieceSize, hex.ExtentData - address)).ToArray());
+        }
+
+        private void OnClosing(object sender, FormClosingEventArgs e)
+        {
+            // A closed dialog loses its handle, and the replies still to come need it: it stays open
+            // until the write ends or fails.
+            e.Cancel = writing;
         }
 
         private void OnStatus(object sender, EventArgs e)

@@ -80,10 +80,10 @@ namespace SunFlower.Tests
             using (var line = new DeviceLine())
             using (var station = new Station(line.Port))
             {
-                station.Manager.Send(new CMD_SET_COORD(59.9386, 30.3141, 1005));
-                Assert.Equal(1005u, station.Block<BLK_TYPE_COORD_MBARS>().Param);
-                Assert.Equal("59.9386", station.Block<BLK_TYPE_COORD_Y>().Param);
-                Assert.Equal("30.3141", station.Block<BLK_TYPE_COORD_X>().Param);
+                station.Manager.Send(new CMD_SET_COORD(-33.8688, 151.2093, 998));
+                Assert.Equal(998u, station.Block<BLK_TYPE_COORD_MBARS>().Param);
+                Assert.Equal("-33.8688", station.Block<BLK_TYPE_COORD_Y>().Param);
+                Assert.Equal("151.2093", station.Block<BLK_TYPE_COORD_X>().Param);
             }
         }
 
