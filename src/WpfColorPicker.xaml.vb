@@ -48,6 +48,12 @@ Namespace CustomColorWpf
             Close()
         End Sub
 
+        Private Sub CancelClick(sender As Object, e As RoutedEventArgs)
+            ' IsCancel alone closes only a picker shown with ShowDialog. There it acts after this
+            ' handler, when the dialog has already ended, and does nothing more.
+            Close()
+        End Sub
+
         Private Sub WindowClosing(sender As Object, e As CancelEventArgs)
             RaiseEvent ExitColor(meColor, isEsc)
         End Sub
