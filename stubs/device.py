@@ -3,8 +3,8 @@
 
 It opens its end of a pty pair (made by socat) as a plain file, reads the program's frames, drops a
 frame whose CRC is wrong and answers each request frame with one reply frame of the same framing,
-from its own state: a clock, the station coordinates and pressure, the two axis positions and the
-program memory. It prints a line for each command it handles.
+from its own state: a clock, the station coordinates and pressure and the two axis positions; a
+program memory write is acknowledged. It prints a line for each command it handles.
 
 usage: device.py PORT [--lat DEG] [--lon DEG] [--mbar HPA]
 """
@@ -69,7 +69,6 @@ class Device:
         self.clock_offset = timedelta(0)
         self.lat, self.lon, self.mbar = lat, lon, mbar
         self.pos_x = self.pos_y = 0
-        self.memory = {}
 
     def now(self):
         return datetime.now(timezone.utc) + self.clock_offset
@@ -121,8 +120,6 @@ class Device:
             elif header == WRITE_PROG_MEM:
                 address = struct.unpack("<I", values[PROG_ADRS][:4])[0]
                 data = values[PROG_BYTES]
-                for i, byte in enumerate(data):
-                    self.memory[address + i] = byte
                 reply += block(PROG_RSLT, b"\0")
                 log("WRITE_PROG_MEM", "%05X %s" % (address, data.hex(" ").upper()))
             elif header < 0x80:
