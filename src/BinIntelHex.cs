@@ -77,6 +77,9 @@ namespace SunFlower
                     {
                         case 0:
                             {    // data
+                                // Data past the 128 KB buffer is not program memory: it is skipped
+                                // and left out of the extent.
+                                if (extendedAddr + addr + size > hexData.Length) continue;
                                 data.CopyTo(hexData, extendedAddr + addr);
                                 break;
                             }
@@ -104,14 +107,14 @@ namespace SunFlower
                                 break;
                             }
                     }
-                    // One past the highest address, e.g. base 0x10000, addr 0x0100, 16 bytes gives
-                    // 0x10110.
-                    extent = Math.Max(extent, extendedAddr + addr + size);  // find total extent of HEX object
+                    // One past the highest data address, e.g. base 0x10000, addr 0x0100, 16 bytes
+                    // gives 0x10110.
+                    if (type == 0) extent = Math.Max(extent, extendedAddr + addr + size);  // find total extent of HEX object
                 }
             }
         }
 
-        public string ToString()
+        public override string ToString()
         {
             StringBuilder strout = new StringBuilder();
             // Dumps the whole buffer regardless of extent; five hex digits fit the top row 1FFF0.

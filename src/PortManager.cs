@@ -64,6 +64,8 @@ namespace SunFlower
         }
         public void Dispose()
         {
+            // An open session's timer would otherwise still fire and report through the closed port.
+            sessionTimer.Enabled = false;
             if (portHandler != null) portHandler.Dispose();
         }
         public void SetPort(string Name, int Rate)
@@ -83,8 +85,9 @@ namespace SunFlower
 
         public void AddToSend(FLABase FLA)
         {
-            // Queued commands go out oldest first, one per Free status.
-            commandChain.Add(FLA);
+            // Queued commands go out oldest first, one per Free status. The queue is also changed on
+            // the port's and the session timer's threads, so each change holds its lock.
+            lock (commandChain) commandChain.Add(FLA);
         }
 
 
@@ -179,17 +182,22 @@ namespace SunFlower
                 case PortStatus.Error:
                     sessionTimer.Enabled = false;
                     // Any error drops every queued command.
-                    commandChain.Clear();
+                    lock (commandChain) commandChain.Clear();
                     break;
                 case PortStatus.Free:
                     // Send returns early while the timer is on, so it must be disabled before the
                     // next queued command goes out.
                     sessionTimer.Enabled = false;
-                    if (commandChain.Count > 0)
-                    {
-                        Send(commandChain[0]);
-                        commandChain.RemoveAt(0);
-                    }
+                    // Taken under the lock but sent outside it: Send raises statuses that listeners
+                    // may Invoke onto the form's thread, which may be waiting in AddToSend.
+                    FLABase next = null;
+                    lock (commandChain)
+                        if (commandChain.Count > 0)
+                        {
+                            next = commandChain[0];
+                            commandChain.RemoveAt(0);
+                        }
+                    if (next != null) Send(next);
                     break;
             }
             // A queued Send above raises Write and Waiting first, so listeners get Free after

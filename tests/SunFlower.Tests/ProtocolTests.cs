@@ -91,6 +91,8 @@ namespace SunFlower.Tests
                 Record(0, 2, 0x08, 0x00), Record(0x0010, 0, 0xAA),
                 Record(0, 4, 0x00, 0x01), Record(0x0020, 0, 0xBB),
                 Record(0, 5, 0x00, 0x00, 0x00, 0x00),
+                // Past the 128 KB of program memory, as a configuration word is.
+                Record(0, 4, 0x00, 0x30), Record(0x0000, 0, 0xDD),
                 Record(0, 1), Record(0x0030, 0, 0xCC) });
             var hex = new BinIntelHEX(file);
             Assert.Equal(new byte[] { 0x01, 0x02, 0xFF }, hex.HEXdata.Take(3));
@@ -100,6 +102,7 @@ namespace SunFlower.Tests
             Assert.Equal(0xFF, hex.HEXdata[0x10030]);
             Assert.Equal(0x10021, hex.ExtentData);
             Assert.StartsWith("00000: 01 02 FF", hex.ToString());
+            Assert.Equal(hex.ToString(), $"{hex}");
         }
 
         [Theory]
