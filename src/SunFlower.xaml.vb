@@ -128,6 +128,8 @@ Partial Public Class SunFlower
     End Sub
 
     Private Sub SeedsColor_OnClick(sender As Object, e As RoutedEventArgs)
+        ' Only one picker stays open, the one that _clr and the close button reach.
+        If _clr IsNot Nothing Then _clr.Close()
         _clr = New CustomColorWpf.WpfColorPicker
         _clr.Topmost = True
         _clr.meColor = CType(SeedsColor.Background, System.Windows.Media.SolidColorBrush)
@@ -191,6 +193,8 @@ Partial Public Class SunFlower
         Catch ex As Exception
             I1 = 3000
         End Try
+        ' With no seeds there is nothing to draw, and the sizes below would divide 0 by 0.
+        If I1 < 1 Then Exit Sub
 
 
         Dim ChangeWidthHeight As Boolean = False
@@ -253,11 +257,9 @@ Partial Public Class SunFlower
 
             If ChangeWidthHeight OrElse ChangeColor Then
 
-                Dim r2 As New Random()
-
                 ' Every public property of Brushes is a static SolidColorBrush, so GetValue with
                 ' no target and the DirectCast both hold.
-                Dim data = dBrushes(r2.Next(dBrushes.Count - 1))
+                Dim data = dBrushes(u.Next(dBrushes.Count - 1))
                 Dim brush As Windows.Media.SolidColorBrush = DirectCast(data.GetValue(Nothing, Nothing), Windows.Media.SolidColorBrush)
                 ' DrawEllipse reads the fill from this button's background, so changing it
                 ' recolours only the following seeds.
@@ -386,7 +388,7 @@ Partial Public Class SunFlower
             Dim name As String = mi.Name
             MessageBox.Show("Error" & "In " & name & ": " & Environment.NewLine & generatedExceptionName.ToString)
         Finally
-            bmp.Clear()
+            If bmp IsNot Nothing Then bmp.Clear()
             GC.Collect()
             GC.WaitForPendingFinalizers()
         End Try
