@@ -9,7 +9,7 @@ namespace SunFlower
     {
         PortManager portManager;
         PortDialog PortDlg;
-        TimeDialog SetGTMDlg;
+        TimeDialog SetGMTDlg;
         CoordinateDialog SetCrdDlg;
         PositionDialog SetPosDlg;
         VerificationDialog VerificationDlg;
@@ -50,7 +50,7 @@ namespace SunFlower
                     portManager.AddToSend(new CMD_GET_COORD());
                     portManager.Send(new CMD_GET_TIMESTR());
 
-                    SetGTMDlg = new TimeDialog(portManager);
+                    SetGMTDlg = new TimeDialog(portManager);
                     SetPosDlg = new PositionDialog(portManager);
                     SetCrdDlg = new CoordinateDialog(portManager);
 
@@ -128,7 +128,7 @@ namespace SunFlower
         }
         private void OnStatus(object sender, EventArgs e)
         {
-            string str = ((StatusEventArgs)e).Mesage;
+            string str = ((StatusEventArgs)e).Message;
             this.Invoke(new MethodInvoker(delegate()
             {
                 toolStripStatusLabel1.Text = str;
@@ -167,12 +167,12 @@ namespace SunFlower
         {
             // The designer also wires MouseCaptureChanged on the time labels and group box to this
             // handler, so clicking them opens the dialog too.
-            if (SetGTMDlg.ShowDialog() == DialogResult.OK)
+            if (SetGMTDlg.ShowDialog() == DialogResult.OK)
             {
                 TextDevTime.Text = "N/A";
                 TextSysTime.Text = "N/A";
 
-                portManager.Send(new CMD_SET_TIME_FROMSTR(SetGTMDlg.dateTime));
+                portManager.Send(new CMD_SET_TIME_FROMSTR(SetGMTDlg.dateTime));
             }
         }
 

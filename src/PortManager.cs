@@ -202,7 +202,7 @@ namespace SunFlower
             }
             // A queued Send above raises Write and Waiting first, so listeners get Free after
             // those.
-            this.OnActionStatus(((StatusEventArgs)e).Status, ((StatusEventArgs)e).Mesage);
+            this.OnActionStatus(((StatusEventArgs)e).Status, ((StatusEventArgs)e).Message);
         }
     }
 }

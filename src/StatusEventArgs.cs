@@ -8,21 +8,21 @@ namespace SunFlower
     class StatusEventArgs : EventArgs
     {
         PortStatus status;
-        String mesage;
+        String message;
         public StatusEventArgs(PortStatus sts, String msg)
         {
             this.status = sts;
-            this.mesage = msg;
+            this.message = msg;
         }
         public PortStatus Status
         {
             get { return status; }
             set { status = value; }
         }
-        public String Mesage
+        public String Message
         {
-            get { return mesage; }
-            set { mesage = value; }
+            get { return message; }
+            set { message = value; }
         }
 
     }

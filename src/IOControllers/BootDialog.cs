@@ -103,7 +103,7 @@ namespace SunFlower.IOControllers
                 {
                     // PortManager drops the queued pieces on any error.
                     writing = false;
-                    info.Text = "Ошибка записи (" + written + " из " + pieces + "): " + status.Mesage;
+                    info.Text = "Ошибка записи (" + written + " из " + pieces + "): " + status.Message;
                 }
                 else if (++written == pieces)
                 {

@@ -23,13 +23,13 @@ namespace SunFlower.LineAssembly
         }
 
         /// <summary>
-        /// data[position] is the header and the next lenght bytes are the content. Running past the
+        /// data[position] is the header and the next length bytes are the content. Running past the
         /// end of data throws.
         /// </summary>
-        public AssemblageItem(byte[] data, uint position, uint lenght)
+        public AssemblageItem(byte[] data, uint position, uint length)
         {
             this.header = data[position];
-            this.content = new byte[lenght];
+            this.content = new byte[length];
             Array.Copy(data, position + 1, content, 0, content.Length);
         }
 

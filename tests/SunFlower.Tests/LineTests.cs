@@ -108,7 +108,7 @@ namespace SunFlower.Tests
             using (var station = new Station(line.Port))
             {
                 station.Manager.SetPort(line.Port, 19200);
-                Assert.Contains(station.Statuses, s => s.Status == PortStatus.Free && s.Mesage.EndsWith("19200 b/s"));
+                Assert.Contains(station.Statuses, s => s.Status == PortStatus.Free && s.Message.EndsWith("19200 b/s"));
                 station.Manager.Send(new CMD_GET_COORD());
                 Assert.Equal(1013u, station.Block<BLK_TYPE_COORD_MBARS>().Param);
             }
@@ -124,7 +124,7 @@ namespace SunFlower.Tests
                 Assert.True(station.Manager.Session);
                 // A command sent while a session is open is dropped, as Form1's search items are.
                 station.Manager.Send(new CMD_RECALIBRATE_X());
-                Assert.True(DeviceLine.WaitFor(() => station.Statuses.Any(s => s.Mesage == "Прибор недоступен")), string.Join("; ", station.Statuses.Select(s => s.Status + " " + s.Mesage)));
+                Assert.True(DeviceLine.WaitFor(() => station.Statuses.Any(s => s.Message == "Прибор недоступен")), string.Join("; ", station.Statuses.Select(s => s.Status + " " + s.Message)));
                 Assert.False(station.Manager.Session);
                 Thread.Sleep(1500);
                 Assert.Single(station.Statuses, s => s.Status == PortStatus.Write);
