@@ -118,7 +118,7 @@ namespace SunFlower
         {
             StringBuilder strout = new StringBuilder();
             // Dumps the whole buffer regardless of extent; five hex digits fit the top row 1FFF0.
-            for (int i = 0; i < 0x20000; i += 16)
+            for (int i = 0; i < HEXdata.Length; i += 16)
             {
                 StringBuilder line = new StringBuilder(i.ToString("X5") + ": ");
                 for (int j = 0; j < 16; j++)

@@ -174,15 +174,11 @@ namespace SunFlower
                     this.OnActionStatus(PortStatus.Read, "Прием...");
                     // Bytes are skipped until the 0xAA (170) sync byte arrives, so the 0xFF
                     // lead-in and any noise are dropped.
-                    int prefix;
                     int received;
                     do
                     {
-
-                        prefix = 170;
                         received = serialPort.ReadByte();
-
-                    } while (prefix != received);
+                    } while (received != 170);
 
                     // 0x55 must follow 0xAA. If it does not, nothing is reported and the frame is
                     // abandoned.
@@ -197,7 +193,7 @@ namespace SunFlower
                         uint len = BaseLineAssembly.toUInt(Lo, Hi);
                         // Only container frames (type 0) are read. Any other type leaves its bytes
                         // to be skipped by the next sync search.
-                        if (type == 0)
+                        if (type == CMD.BLK_TYPE_CONTAINER)
                         {
                             byte[] result = { Lo, Hi, type };
                             // The three header bytes are kept and the rest is zero-filled up to

@@ -87,9 +87,7 @@ namespace SunFlower.LineAssembly
             byte[] Data = this.BytePacket();
             // The CRC covers length, type and blocks but not the lead-in or sync, which matches
             // the receive check.
-            byte[] CrC16 = CRC(Data);
-
-            return MySign.Concat(Data).ToArray().Concat(CrC16).ToArray();
+            return MySign.Concat(Data).Concat(CRC(Data)).ToArray();
         }
 
         public static UInt16 CRC16(byte[] msg)
@@ -114,8 +112,7 @@ namespace SunFlower.LineAssembly
         {
             UInt16 crc16 = CRC16(msg);
             // The high byte goes first on the wire, unlike lengths and values.
-            byte[] result = { Convert.ToByte(crc16 / 256), Convert.ToByte((crc16 & 0xFF)) };
-            return result;
+            return new byte[] { Convert.ToByte(crc16 / 256), Convert.ToByte(crc16 & 0xFF) };
         }
 
         /// <summary>
@@ -201,7 +198,7 @@ namespace SunFlower.LineAssembly
         {
             // Casting to int makes the 32-bit value signed before the division, so FF FF FF FF
             // gives -1/3200.
-            return (Double)((int)toUInt(msg, index) / 3200.0) ;
+            return (int)toUInt(msg, index) / 3200.0;
         }
         public static Double toDouble(byte[] msg)
         {
