@@ -71,7 +71,7 @@ Partial Public Class SunFlower
         ' The seed colour picker is opened modelessly and kept in _clr, so it is closed along with
         ' this window.
         If _clr IsNot Nothing Then
-            CType(_clr, Window).Close()
+            _clr.Close()
 
         End If
         Close()
@@ -179,22 +179,22 @@ Partial Public Class SunFlower
         Dim r As New Random()
         Dim t As New Random()
         Dim u As New Random()
-        Dim i As New Random()
 
 
-        Dim I1 As Integer
+        Dim seedCount As Integer
 
         Dim dist As Double
 
         Dim posx, posy As Double
-        ' Non-numeric text falls back to 3000. The loop runs 0 To I1, so I1 + 1 seeds are drawn.
+        ' Non-numeric text falls back to 3000. The loop runs 0 To seedCount, so seedCount + 1
+        ' seeds are drawn.
         Try
-            I1 = SeedsNumber.Text
+            seedCount = SeedsNumber.Text
         Catch ex As Exception
-            I1 = 3000
+            seedCount = 3000
         End Try
         ' With no seeds there is nothing to draw, and the sizes below would divide 0 by 0.
-        If I1 < 1 Then Exit Sub
+        If seedCount < 1 Then Exit Sub
 
 
         Dim ChangeWidthHeight As Boolean = False
@@ -226,17 +226,17 @@ Partial Public Class SunFlower
 
         Dim allProps As PropertyInfo() = GetType(Brushes).GetProperties()
 
-        For i2 As Integer = 0 To allProps.Length - 1
-            dBrushes.Add(allProps(i2))
+        For i As Integer = 0 To allProps.Length - 1
+            dBrushes.Add(allProps(i))
 
         Next
 
-        For i3 As Integer = 0 To 54 'List of Brushes
+        For i As Integer = 0 To 54 'List of Brushes
             brList.Add(dBrushes(t.Next(0, dBrushes.Count - 1)))
         Next
 
 
-        For k As Integer = 0 To I1
+        For k As Integer = 0 To seedCount
 
 
             If IsStop Then
@@ -247,7 +247,7 @@ Partial Public Class SunFlower
             ' Radius grows as k^s over half the seed count. With 3000 seeds the last seed lands
             ' about 282 units out (3000^1.618 ≈ 422700, divided by 1500), which nearly reaches the
             ' vertical edge of the 560-high canvas.
-            dist = Math.Pow(k, s) / (I1 / 2)
+            dist = Math.Pow(k, s) / (seedCount / 2)
             ' Whole turns drop out of 2π·s·k, so consecutive seeds step by 2π(s−1), about 222.5°.
             ' That is the golden angle, 137.5°, taken the other way round.
             a = 2 * Math.PI * s * k
@@ -279,14 +279,12 @@ Partial Public Class SunFlower
 
             If ChangeWidthHeight Then
                 SliderWidth.Value = q.Next(1, 12)
-                SliderWidth.Value = q.Next(1, 12)
-                SliderWidth.Value = q.Next(1, 12)
                 SliderHeight.Value = r.Next(1, 12)
             End If
 
-            ' Seed size scales from 0 at k = 0 up to 10 at k = I1. With the default slider value
-            ' of 3, the last seed is 30 units across.
-            Me.DrawEllipse(New System.Drawing.Point(CInt(posx), CInt(posy)), k / (I1 / 10.0))
+            ' Seed size scales from 0 at k = 0 up to 10 at k = seedCount. With the default slider
+            ' value of 3, the last seed is 30 units across.
+            Me.DrawEllipse(New System.Drawing.Point(CInt(posx), CInt(posy)), k / (seedCount / 10.0))
 
             ' Waiting for a Background-priority no-op lets pending input and rendering run first.
             ' This is what makes each ellipse appear as it is drawn and lets the Space key set
@@ -357,8 +355,7 @@ Partial Public Class SunFlower
 
             Dim result As Nullable(Of Boolean) = dlg.ShowDialog()
             If result = True Then
-                Dim filename As String = dlg.FileName
-                Me.SaveRtb(filename)
+                Me.SaveRtb(dlg.FileName)
             End If
 
         End If
@@ -382,11 +379,8 @@ Partial Public Class SunFlower
             End Using
 
 
-        Catch generatedExceptionName As Exception
-            Dim mi As System.Reflection.MethodInfo
-            mi = System.Reflection.MethodInfo.GetCurrentMethod
-            Dim name As String = mi.Name
-            MessageBox.Show("Error" & "In " & name & ": " & Environment.NewLine & generatedExceptionName.ToString)
+        Catch ex As Exception
+            MessageBox.Show("Error" & "In " & System.Reflection.MethodInfo.GetCurrentMethod.Name & ": " & Environment.NewLine & ex.ToString)
         Finally
             If bmp IsNot Nothing Then bmp.Clear()
             GC.Collect()
@@ -415,11 +409,8 @@ Partial Public Class SunFlower
             be.LicenseInfo = ""
             be.ShowDialog()
             be = Nothing
-        Catch generatedExceptionName As Exception
-            Dim mi As System.Reflection.MethodInfo
-            mi = System.Reflection.MethodInfo.GetCurrentMethod
-            Dim name As String = mi.Name
-            MessageBox.Show("Error in  " & name & ": " & Environment.NewLine & generatedExceptionName.ToString)
+        Catch ex As Exception
+            MessageBox.Show("Error in  " & System.Reflection.MethodInfo.GetCurrentMethod.Name & ": " & Environment.NewLine & ex.ToString)
         End Try
 
     End Sub
